@@ -1,0 +1,3 @@
+Public Class AboutForm
+
+End Class
