@@ -19,7 +19,7 @@ Friend Class RubyContext
 
     Public Sub New(manager As ScriptDomainManager, options As IDictionary(Of String, Object))
         MyBase.New(manager)
-        Dim bridge = Path.Combine(Path.GetDirectoryName(GetType(RubyContext).Assembly.Location), "bridge.rb")
+        Dim bridge = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bridge.rb")
         Dim info As New ProcessStartInfo("ruby", """" & bridge & """")
         info.UseShellExecute = False
         info.RedirectStandardInput = True
