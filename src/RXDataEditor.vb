@@ -231,8 +231,7 @@ Public Class RXDataEditor
         Catch ex As Exception
 
         End Try
-        Dim savThread As New System.Threading.Thread(AddressOf SaveAll)
-        savThread.Start()
+        SaveAll()
 
     End Sub
 
@@ -251,9 +250,6 @@ Public Class RXDataEditor
     End Sub
 
     Private Sub RXDataEditor_Load(sender As Object, e As EventArgs) Handles Me.Load
-        ' SaveAll runs on a worker thread and updates labels, the progress bar and menu items.
-        ' With this check off, those calls do not throw.
-        CheckForIllegalCrossThreadCalls = False
         FolderBrowserDialog1.SelectedPath = My.Settings.DataDir
     End Sub
 End Class
