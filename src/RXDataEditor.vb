@@ -41,9 +41,8 @@ Public Class RXDataEditor
                 If clFlag = False Then
                     Dim result = ""
                     If index = "Maps" Then
-                        ' The file name is zero-padded to three digits, so subindex 7 gives
-                        ' "Map007".
-                        result = Me.ExecuteRuby("get_map_data", "Map" & String.Format("{0:D3}", subindex), "note")
+                        ' A map node's Name is its file name, MapNNN, whose number may follow a gap.
+                        result = Me.ExecuteRuby("get_map_data", tree.SelectedNode.Name, "note")
                     Else
                         result = Me.ExecuteRuby("get_data", index, subindex, "note")
                     End If
@@ -118,8 +117,8 @@ Public Class RXDataEditor
         tree.Nodes.Add("Maps", "Maps")
         If File.Exists(path & "\" & "MapInfos.rxdata") Then
             Me.ExecuteRuby("load_file", "MapInfos")
-            ' There is one slot per possible file from Map001 to Map999. If MapInfos.rxdata is
-            ' missing, no "Maps" key is added.
+            ' There is one slot per map node, in the tree's order, for up to 999 maps. If
+            ' MapInfos.rxdata is missing, no "Maps" key is added.
             notes = New String(999) {}
             tempNotes.Add("Maps", notes)
             clearedFlagA = New Boolean(999) {}
@@ -134,7 +133,7 @@ Public Class RXDataEditor
                 Me.ExecuteRuby("load_file", filename)
                 name = Me.ExecuteRuby("get_data", "MapInfos", pageNumber, "name")
                 tree.Nodes(tree.Nodes.Count - 1).Nodes.Add(filename, pageNumber & ": " & name)
-                tempNotes("Maps")(pageNumber - 1) = Me.ExecuteRuby("get_map_data", filename, "note")
+                tempNotes("Maps")(tree.Nodes(tree.Nodes.Count - 1).Nodes.Count - 1) = Me.ExecuteRuby("get_map_data", filename, "note")
             End If
         Next
     End Sub
@@ -152,7 +151,7 @@ Public Class RXDataEditor
                 note = Replace(note, vbCrLf, "\r\n")
                 If (Not note = "") And (Not note = Nothing) Then
                     If index = "Maps" Then
-                        Dim fname = "Map" & String.Format("{0:D3}", i + 1)
+                        Dim fname = tree.Nodes("Maps").Nodes(i).Name
                         Me.ExecuteRuby("save_map_note", fname, note)
                     Else
                         Me.ExecuteRuby("save_note", index, i + 1, note)
@@ -162,7 +161,7 @@ Public Class RXDataEditor
                 ' empty editor alone never erases a stored note.
                 If note = "" And cleared = True Then
                     If index = "Maps" Then
-                        Dim fname = "Map" & String.Format("{0:D3}", i + 1)
+                        Dim fname = tree.Nodes("Maps").Nodes(i).Name
                         Me.ExecuteRuby("save_map_note", fname, "")
                     Else
                         Me.ExecuteRuby("save_note", index, i + 1, "")
