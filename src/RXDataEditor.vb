@@ -28,6 +28,9 @@ Public Class RXDataEditor
     Private Sub tree_AfterSelect(sender As Object, e As System.Windows.Forms.TreeViewEventArgs) Handles tree.AfterSelect
         Try
             Dim index = tree.SelectedNode.Parent.Name
+            ' An entry whose note cannot be read shows no text, so the previous entry's text is not
+            ' cached and saved under it.
+            txtEditor.Text = ""
             Dim subindex = tree.SelectedNode.Index + 1
             Dim notes = tempNotes(index)
             Dim note = notes(tree.SelectedNode.Index)
