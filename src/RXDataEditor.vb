@@ -82,6 +82,9 @@ Public Class RXDataEditor
     Private Sub LoadRxdataFiles(ByVal path As String)
         ' Hashtable.Add throws on a duplicate key, so every map is emptied before a folder is
         ' reloaded. LoadMaps relies on this clearing, so it must run after this method.
+        ' Mono keeps a removed node selected, and BeforeSelect would then cache the editor text
+        ' under the same slot of the new folder, so the selection is dropped first.
+        tree.SelectedNode = Nothing
         tree.Nodes.Clear()
         tempNotes.Clear()
         clearedFlags.Clear()

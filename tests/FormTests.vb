@@ -20,8 +20,8 @@ Public Class FormTests
     End Function
 
     ''' <summary>Opens the folder through 文件 → 打开文件夹, confirming the dialog that preselects it.</summary>
-    Private Shared Function OpenFolder(folder As String) As Global.RXDataEditor.RXDataEditor
-        Dim form As New Global.RXDataEditor.RXDataEditor()
+    Private Shared Function OpenFolder(folder As String, Optional form As Global.RXDataEditor.RXDataEditor = Nothing) As Global.RXDataEditor.RXDataEditor
+        If form Is Nothing Then form = New Global.RXDataEditor.RXDataEditor()
         form.Show()
         form.FolderBrowserDialog1.SelectedPath = folder
         Dim timer As New Timer()
@@ -71,6 +71,12 @@ Public Class FormTests
             Assert.Equal({"1: Map 1", "3: Map 3"}, Texts(form.tree.Nodes(2).Nodes))
             Assert.Equal(folder, form.lblDir.Text)
             Assert.Equal(folder, Global.RXDataEditor.My.Settings.DataDir)
+            form.tree.SelectedNode = form.tree.Nodes(0).Nodes(0)
+            form.txtEditor.Text = "unsaved"
+            OpenFolder(MakeData("1"), form)
+            form.tree.SelectedNode = form.tree.Nodes(0).Nodes(1)
+            form.tree.SelectedNode = form.tree.Nodes(0).Nodes(0)
+            Assert.Equal({"第一行", "第二行"}, form.txtEditor.Lines)
         End Using
     End Sub
 
