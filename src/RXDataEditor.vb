@@ -112,7 +112,7 @@ Public Class RXDataEditor
                 For i = 1 To notesLength - 1
                     Dim name = Me.ExecuteRuby("get_data", filename, i, "name")
                     tree.Nodes(tree.Nodes.Count - 1).Nodes.Add(filename, i & ": " & name)
-                    notes(i - 1) = Me.ExecuteRuby("get_data", filename, i, "note")
+                    notes(i - 1) = Replace(Me.ExecuteRuby("get_data", filename, i, "note"), "\r\n", vbCrLf)
                 Next
             End If
         Next
@@ -139,7 +139,7 @@ Public Class RXDataEditor
                 Me.ExecuteRuby("load_file", filename)
                 name = Me.ExecuteRuby("get_data", "MapInfos", pageNumber, "name")
                 tree.Nodes(tree.Nodes.Count - 1).Nodes.Add(filename, pageNumber & ": " & name)
-                tempNotes("Maps")(tree.Nodes(tree.Nodes.Count - 1).Nodes.Count - 1) = Me.ExecuteRuby("get_map_data", filename, "note")
+                tempNotes("Maps")(tree.Nodes(tree.Nodes.Count - 1).Nodes.Count - 1) = Replace(Me.ExecuteRuby("get_map_data", filename, "note"), "\r\n", vbCrLf)
             End If
         Next
     End Sub
