@@ -11,7 +11,7 @@ Public Class RXDataEditor
     ''' Fields initialize in order. The script must run before the RXData class is looked up, and
     ''' the engine must exist before either.
     ''' </summary>
-    Dim sth = engine.ExecuteFile("Rb\rxdata.rb")
+    Dim scriptScope = engine.ExecuteFile("Rb\rxdata.rb")
     Dim klass As IronRuby.Builtins.RubyClass = engine.Runtime.Globals.GetVariable("RXData")
     Dim instance As IronRuby.Builtins.RubyObject = engine.Operations.CreateInstance(klass)
     Private Sub Test()
@@ -133,12 +133,12 @@ Public Class RXDataEditor
             vFlags.Add("Maps", vflagA)
         End If
         Dim filename As String, name As Object
-        For pageNumber = 1 To 999
-            filename = "Map" & String.Format("{0:D3}", pageNumber)
+        For mapNumber = 1 To 999
+            filename = "Map" & String.Format("{0:D3}", mapNumber)
             If File.Exists(path & "\" & filename & ".rxdata") Then
                 Me.ExecuteRuby("load_file", filename)
-                name = Me.ExecuteRuby("get_data", "MapInfos", pageNumber, "name")
-                tree.Nodes(tree.Nodes.Count - 1).Nodes.Add(filename, pageNumber & ": " & name)
+                name = Me.ExecuteRuby("get_data", "MapInfos", mapNumber, "name")
+                tree.Nodes(tree.Nodes.Count - 1).Nodes.Add(filename, mapNumber & ": " & name)
                 tempNotes("Maps")(tree.Nodes(tree.Nodes.Count - 1).Nodes.Count - 1) = Replace(Me.ExecuteRuby("get_map_data", filename, "note"), "\r\n", vbCrLf)
             End If
         Next
