@@ -6,7 +6,7 @@ Public Class RXDataEditor
     Dim currentPath As String
     Dim tempNotes As New System.Collections.Hashtable
     Dim clearedFlags As New System.Collections.Hashtable
-    Dim vFlags As New System.Collections.Hashtable
+    Dim viewedFlags As New System.Collections.Hashtable
     ''' <summary>
     ''' Fields initialize in order. The script must run before the RXData class is looked up, and
     ''' the engine must exist before either.
@@ -36,8 +36,8 @@ Public Class RXDataEditor
             Dim note = notes(tree.SelectedNode.Index)
             Dim clFlagArr = clearedFlags(index)
             Dim clFlag = clFlagArr(tree.SelectedNode.Index)
-            Dim vFlagArr = vFlags(index)
-            vFlagArr(tree.SelectedNode.Index) = True
+            Dim viewedFlagArr = viewedFlags(index)
+            viewedFlagArr(tree.SelectedNode.Index) = True
             ' An empty cached note means nothing was cached for this entry, so it is read again
             ' from Ruby unless it was cleared.
             If note = "" Then
@@ -88,12 +88,12 @@ Public Class RXDataEditor
         tree.Nodes.Clear()
         tempNotes.Clear()
         clearedFlags.Clear()
-        vFlags.Clear()
+        viewedFlags.Clear()
         Me.ExecuteRuby("setup", path)
         ' A length above 32767 cannot be converted to Short and throws.
         Dim notesLength As Short
         Dim notes() As String
-        Dim clearedFlagA(), vflagA() As Boolean
+        Dim clearedFlagA(), viewedFlagA() As Boolean
         For index = 0 To filenames.Length - 1
             Dim filename = filenames(index)
             If File.Exists(path & "\" & filename & ".rxdata") Then
@@ -107,8 +107,8 @@ Public Class RXDataEditor
                 tempNotes.Add(filename, notes)
                 clearedFlagA = New Boolean(notesLength) {}
                 clearedFlags.Add(filename, clearedFlagA)
-                vflagA = New Boolean(notesLength) {}
-                vFlags.Add(filename, vflagA)
+                viewedFlagA = New Boolean(notesLength) {}
+                viewedFlags.Add(filename, viewedFlagA)
                 For i = 1 To notesLength - 1
                     Dim name = Me.ExecuteRuby("get_data", filename, i, "name")
                     tree.Nodes(tree.Nodes.Count - 1).Nodes.Add(filename, i & ": " & name)
@@ -119,7 +119,7 @@ Public Class RXDataEditor
     End Sub
     Private Sub LoadMaps(ByVal path As String)
         Dim notes() As String
-        Dim clearedFlagA(), vflagA() As Boolean
+        Dim clearedFlagA(), viewedFlagA() As Boolean
         tree.Nodes.Add("Maps", "Maps")
         If File.Exists(path & "\" & "MapInfos.rxdata") Then
             Me.ExecuteRuby("load_file", "MapInfos")
@@ -129,8 +129,8 @@ Public Class RXDataEditor
             tempNotes.Add("Maps", notes)
             clearedFlagA = New Boolean(999) {}
             clearedFlags.Add("Maps", clearedFlagA)
-            vflagA = New Boolean(999) {}
-            vFlags.Add("Maps", vflagA)
+            viewedFlagA = New Boolean(999) {}
+            viewedFlags.Add("Maps", viewedFlagA)
         End If
         Dim filename As String, name As Object
         For mapNumber = 1 To 999
@@ -151,7 +151,7 @@ Public Class RXDataEditor
             For i = 0 To tempNotes(index).length - 1
                 ' Only entries the user has selected since loading are written back, so notes
                 ' never opened keep whatever the data files already hold.
-                If vFlags(index)(i) <> True Then Continue For
+                If viewedFlags(index)(i) <> True Then Continue For
                 note = tempNotes(index)(i)
                 cleared = clearedFlags(index)(i)
                 note = Replace(note, vbCrLf, "\r\n")
