@@ -212,7 +212,6 @@ Public Class RXDataEditor
             ' Picking the same folder again does not reload it, so unsaved edits are kept.
             If FolderBrowserDialog1.SelectedPath = currentPath Then Exit Sub
             currentPath = FolderBrowserDialog1.SelectedPath
-            'code here to load and parse files
             LoadRxdataFiles(currentPath)
             LoadMaps(currentPath)
             lblDir.Text = currentPath
